@@ -198,6 +198,20 @@ Partial Class Dietary_DietaryCrBillCollection
         tbStaff = tbStaff + "</table>"
         Return tbStaff
     End Function
+    <System.Web.Services.WebMethod()>
+    Public Shared Function LoadClients(ByVal paramData As Dictionary(Of String, String)) As String
+        Dim billcollBLL As New Cylaza.Mediware.CAS.Domain.DietaryCrBillCollectionBLL
+        Dim strOptions As String = ""
+        Try
+            For Each dr As DataRow In billcollBLL.LoadClients(paramData("name")).Rows
+                strOptions = strOptions + "<option data-code='" & HttpUtility.HtmlAttributeEncode(dr("cu_code")) & "' value='" & HttpUtility.HtmlAttributeEncode(dr("cuc_name")) & "'></option>"
+            Next
+        Catch ex As Exception
+            Dim objGen As New GenFunction
+            objGen.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+        End Try
+        Return strOptions
+    End Function
     <System.Web.Services.WebMethod()> _
     Public Shared Function GetReceiptNo() As String
         Dim CrbillColl As New Cylaza.Mediware.CAS.Domain.DietaryCrBillCollectionBLL
