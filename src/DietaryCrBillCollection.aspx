@@ -135,7 +135,7 @@
                     <input type="button" id="btload" runat="server" value="Load" style="display: none;" />
                     <input type="button" id="btrptclear" runat="server" value="Reset" style="display: none;" />
                 </p>
-                <div id="divbillsearch" runat="server">
+                <div id="divbillsearch" runat="server" style="display: none;">
                     Date <input type="text" id="txtBillDate" runat="server" placeholder="dd/MM/yyyy" />
                     Bill# <input type="text" id="txtSbillno" runat="server" />
                     Name <input type="text" id="txtSname" runat="server" />
