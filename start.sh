@@ -11,7 +11,7 @@ if ! su postgres -c "psql -lqt" | cut -d'|' -f1 | grep -qw dietary; then
 fi
 [ -f /tmp/dietary-nginx.pid ] && nginx -c "$PWD/nginx.conf" -s stop || true
 [ -f /tmp/dietary-mono.pid ] && kill "$(cat /tmp/dietary-mono.pid)" 2>/dev/null && sleep 1 || true
-MONO_IOMAP=all nohup fastcgi-mono-server4 /applications=/:"$PWD/src" /socket=tcp:127.0.0.1:9000 > /tmp/dietary-mono.log 2>&1 &
+nohup fastcgi-mono-server4 /applications=/:"$PWD/src" /socket=tcp:127.0.0.1:9000 > /tmp/dietary-mono.log 2>&1 &
 echo $! > /tmp/dietary-mono.pid
 nginx -c "$PWD/nginx.conf"
 for i in $(seq 60); do

@@ -67,7 +67,6 @@
         $(document).on('click', '#billlist tr.RwData', function () { $(this).addClass('sel').siblings().removeClass('sel'); });
         $(function () {
             GetReceiptNo();
-            Setwindow();
             Sys.WebForms.PageRequestManager.getInstance().add_beginRequest(function () { $('#msg').text(''); });
         });
     </script>
