@@ -113,7 +113,7 @@
                             <td><%# Eval("CMd_date") %></td>
                             <td><%# Eval("CM_NO") %></td>
                             <td><span class="pt"><%# Eval("pt_no") %></span><span class="em"><%# Eval("em_code") %></span></td>
-                            <td><%# Eval("CMc_name") %></td>
+                            <td><asp:Literal runat="server" Mode="Encode" Text='<%# Eval("CMc_name") %>' /></td>
                             <td class="due"><%# Eval("amtdue") %></td>
                             <td><input type="text" id="txtCollAmt" runat="server" value='<%# Eval("collectedamt") %>' onkeypress="return numericOnly(event);" />
                                 <input type="hidden" id="hidCmcslno" runat="server" value='<%# Eval("CMC_slno") %>' /></td>

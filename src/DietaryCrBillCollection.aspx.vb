@@ -86,7 +86,7 @@ Partial Class Dietary_DietaryCrBillCollection
                     Else
                         strtbl = strtbl + "<td>" & dr("em_code") & "</td>"
                     End If
-                    strtbl = strtbl + "<td>" & dr("CMc_name") & "</td>"
+                    strtbl = strtbl + "<td>" & HttpUtility.HtmlEncode(dr("CMc_name")) & "</td>"
                     strtbl = strtbl + "<td>" & dr("amtdue") & "</td>"
                     strtbl = strtbl + "<td> <input type='text' id='txtCollAmt' style='width: 90%;' onkeypress='return numericOnly(event);' runat='server' /> </td>"
                     strtbl = strtbl + "<td style='display:none;'><input type='hidden' id='hidCmcslno' runat='server' value='" & dr("CMC_slno") & "'/>"
@@ -164,9 +164,9 @@ Partial Class Dietary_DietaryCrBillCollection
                         PtType = "Complimentary"
                     End If
                     strtbl = strtbl + "<td>" & PtType & "</td>"
-                    strtbl = strtbl + "<td>" & dr("CUC_NAME") & "</td>"
+                    strtbl = strtbl + "<td>" & HttpUtility.HtmlEncode(dr("CUC_NAME")) & "</td>"
                     strtbl = strtbl + "<td>" & dr("PRN_AMOUNT") & "</td>"
-                    strtbl = strtbl + "<td>" & dr("USC_NAME") & "</td>"
+                    strtbl = strtbl + "<td>" & HttpUtility.HtmlEncode(dr("USC_NAME")) & "</td>"
                     If dr("PRC_CANCEL").ToString() = "C" Then
                         strtbl = strtbl + "<td><input type='checkbox' id='chkcancel' checked='checked' disabled/></td>"
                     Else
@@ -342,6 +342,7 @@ Partial Class Dietary_DietaryCrBillCollection
         Catch ex As Exception
             Dim objGen As New GenFunction
             objGen.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            RunScript("ShowError('Error','Failed to save');", False)
         End Try
     End Sub
     Protected Sub btSave_Click(sender As Object, e As EventArgs) Handles btSave.Click

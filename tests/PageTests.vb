@@ -31,12 +31,14 @@ Public Class PageTests
         Dim byPatient As String = Site.PageMethod("LoadCanbill", "Ptno", "123", "Cucode", "")
         Assert.Contains("Mary Joseph", byPatient)
         Assert.DoesNotContain("Ravi Kumar", byPatient)
+        Assert.Contains("<td>Shah &amp; Sons</td>", Site.PageMethod("LoadCanbill", "Ptno", "", "Cucode", "C004"))
     End Sub
 
     <Fact>
     Public Sub LoadBillListFiltersSavedReceipts()
         Assert.Contains("<td>000001</td><td>Credit</td><td>Staff Welfare Fund</td><td>50.00</td><td>Cashier One</td>",
             Site.PageMethod("loadBillList", "Bdate", "01/08/2026", "Bno", "1", "Pname", "welfare", "Bamt", "50", "Ptype", "R"))
+        Assert.Contains("<td>Shah &amp; Sons</td>", Site.PageMethod("loadBillList", "Bdate", "", "Bno", "2", "Pname", "", "Bamt", "", "Ptype", ""))
         Assert.DoesNotContain("000001", Site.PageMethod("loadBillList", "Bdate", "02/08/2026", "Bno", "1", "Pname", "", "Bamt", "", "Ptype", ""))
         Assert.DoesNotContain("000001", Site.PageMethod("loadBillList", "Bdate", "", "Bno", "", "Pname", "city", "Bamt", "", "Ptype", ""))
     End Sub
@@ -47,7 +49,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub SearchAndSaveWarnWithoutValidClientOrAmount()
+    Public Sub SearchAndSaveWarnWithoutValidClientOrAmountOrWhenSaveFails()
         Dim page As New Site
         page.Open()
         page.Click("btnSearch")
@@ -60,6 +62,13 @@ Public Class PageTests
         page = OpenWithClient("City Care Insurance", "C001")
         page.Click("btSave")
         Assert.Contains("'Enter Collected Amount'", page.Html)
+        page = OpenWithClient("Shah & Sons", "C004")
+        page.Click("btnSearch")
+        Assert.Contains("<td>Shah &amp; Sons</td>", page.Html)
+        page.Fields(page.Fields.Keys.First(Function(k) k.EndsWith("txtCollAmt"))) = "1x"
+        page.Fields("hidCollamt") = "1.00"
+        page.Click("btSave")
+        Assert.Contains("'Failed to save'", page.Html)
     End Sub
 
     <Fact>
