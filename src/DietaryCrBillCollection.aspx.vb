@@ -16,17 +16,11 @@ Partial Class Dietary_DietaryCrBillCollection
     <System.Web.Services.WebMethod()> _
     Public Shared Function ConvertPtno(ByVal paramData As Dictionary(Of String, String)) As String
 
-        Dim BillCancelbll As New Cylaza.Mediware.CAS.Domain.DietBookCancelBLL
-
-        Dim dtDetails As New DataTable
         Dim patid As String
         Dim Ptnoconvert As Domain.PatientBLL
-        Dim str As String = ""
         Ptnoconvert = New Domain.PatientBLL
         Try
-            str = Ptnoconvert.PatientNumberConvert(paramData("type"))
-
-            patid = str
+            patid = Ptnoconvert.PatientNumberConvert(paramData("type"))
 
         Catch ex As Exception
             Dim objGen As New GenFunction
@@ -54,7 +48,7 @@ Partial Class Dietary_DietaryCrBillCollection
         Dim strPredicate As String = ""
         Dim strtbl As String = ""
         Dim patid As String
-        Dim samid As String
+        Dim strtblrw As String
         patid = ""
         Dim Ptnoconvert As Domain.PatientBLL
         Ptnoconvert = New Domain.PatientBLL
@@ -95,26 +89,22 @@ Partial Class Dietary_DietaryCrBillCollection
                 strtbl = strtbl + "</tbody>"
             End If
             strtbl = strtbl + "</table>"
-            samid = strtbl
+            strtblrw = strtbl
         Catch ex As Exception
             Dim objGen As New GenFunction
             objGen.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
-            samid = ""
+            strtblrw = ""
         End Try
-        Return samid
+        Return strtblrw
     End Function
     <WebMethod()>
     Public Shared Function loadBillList(ByVal paramData As Dictionary(Of String, String)) As String
 
         Dim billcollBLL As New Cylaza.Mediware.CAS.Domain.DietaryCrBillCollectionBLL
         Dim dtBilllst As New DataTable
-        Dim objGen As New GenFunction
-        Dim PatientBLL As New Domain.PatientBLL
         Dim strtblrw As String
         Dim strPredicate As String = ""
-        Dim strPrsnid As String = ""
-        Dim strPrsnname As String = ""
-        Dim strStaus As String = ""
+        Dim strBillNo As String = ""
         Dim strtbl As String = ""
         Dim PtType As String
         Try
@@ -123,12 +113,12 @@ Partial Class Dietary_DietaryCrBillCollection
             End If
             If paramData("Bno") <> "" Then
                 If paramData("Bno").Length < 6 Then
-                    strPrsnid = paramData("Bno")
-                    strPrsnid = strPrsnid.PadLeft(6, CChar("0"))
+                    strBillNo = paramData("Bno")
+                    strBillNo = strBillNo.PadLeft(6, "0"c)
                 Else
-                    strPrsnid = paramData("Bno")
+                    strBillNo = paramData("Bno")
                 End If
-                strPredicate = IIf(strPredicate <> "", strPredicate & " And ", "") & "PR_NO = '" & strPrsnid.Replace("'", "''") & "'  "
+                strPredicate = IIf(strPredicate <> "", strPredicate & " And ", "") & "PR_NO = '" & strBillNo.Replace("'", "''") & "'  "
             End If
             If paramData("Pname") <> "" Then
                 strPredicate = IIf(strPredicate <> "", strPredicate & " And ", "") & " UPPER(CUC_NAME) LIKE '%" & paramData("Pname").Trim.ToUpper.Replace("'", "''") & "%'  "
@@ -228,11 +218,6 @@ Partial Class Dietary_DietaryCrBillCollection
         Dim billcollBLL As New Cylaza.Mediware.CAS.Domain.DietaryCrBillCollectionBLL
         Dim dtBilllst As New DataTable
         Dim strPredicate As String = ""
-        Dim strPrsnid As String = ""
-        Dim patid As String
-        Dim Ptnoconvert As Domain.PatientBLL
-        patid = ""
-        Ptnoconvert = New Domain.PatientBLL
         Try
             lblTotColl.InnerHtml = "0.00"
             lblTotDue.InnerHtml = "0.00"
@@ -259,12 +244,12 @@ Partial Class Dietary_DietaryCrBillCollection
             End If
             dtBilllst = billcollBLL.LoadCanbill(strPredicate)
 
-            Dim dc001 As New DataColumn
-            With dc001
+            Dim dcCollectedAmt As New DataColumn
+            With dcCollectedAmt
                 .ColumnName = "collectedamt"
                 .DefaultValue = ""
             End With
-            dtBilllst.Columns.Add(dc001)
+            dtBilllst.Columns.Add(dcCollectedAmt)
             If dtBilllst.Rows.Count > 0 Then
                 RptBillDetl.DataSource = dtBilllst
                 RptBillDetl.DataBind()
@@ -307,7 +292,7 @@ Partial Class Dietary_DietaryCrBillCollection
         Dim CrBillColDtlDto As Core.DietaryCrBillCollectionDetlDto
         Dim crbillColbll As New Cylaza.Mediware.CAS.Domain.DietaryCrBillCollectionBLL
         Dim sttngBll As New Cylaza.Mediware.CAS.Domain.SettingsBLL
-        Dim DietMealDtls As List(Of Core.DietaryCrBillCollectionDetlDto)
+        Dim CrBillColDtls As List(Of Core.DietaryCrBillCollectionDetlDto)
         Dim dhrw As RepeaterItem
 
         Try
@@ -321,19 +306,18 @@ Partial Class Dietary_DietaryCrBillCollection
                     .OU_CODE = Session("OutletCode")
                     .FINYEAR = sttngBll.GetFinancialYear(Date.Now)
                 End With
-                DietMealDtls = New List(Of Core.DietaryCrBillCollectionDetlDto)
+                CrBillColDtls = New List(Of Core.DietaryCrBillCollectionDetlDto)
                 With RptBillDetl
                     For Each dhrw In .Items
-                        Dim b As Integer = dhrw.ItemIndex
-                        If DirectCast(RptBillDetl.Items.Item(b).FindControl("txtCollAmt"), System.Web.UI.HtmlControls.HtmlInputText).Value <> "" And Val(DirectCast(RptBillDetl.Items.Item(b).FindControl("txtCollAmt"), System.Web.UI.HtmlControls.HtmlInputText).Value) <> 0 Then
+                        If DirectCast(dhrw.FindControl("txtCollAmt"), HtmlInputText).Value <> "" And Val(DirectCast(dhrw.FindControl("txtCollAmt"), HtmlInputText).Value) <> 0 Then
                             CrBillColDtlDto = New Core.DietaryCrBillCollectionDetlDto
-                            CrBillColDtlDto.CMC_SLNO = DirectCast(.Items.Item(b).FindControl("hidCmcslno"), HtmlInputHidden).Value
-                            CrBillColDtlDto.PRN_AMOUNT = DirectCast(.Items.Item(b).FindControl("txtCollAmt"), HtmlInputText).Value
-                            DietMealDtls.Add(CrBillColDtlDto)
+                            CrBillColDtlDto.CMC_SLNO = DirectCast(dhrw.FindControl("hidCmcslno"), HtmlInputHidden).Value
+                            CrBillColDtlDto.PRN_AMOUNT = DirectCast(dhrw.FindControl("txtCollAmt"), HtmlInputText).Value
+                            CrBillColDtls.Add(CrBillColDtlDto)
                         End If
                     Next
                 End With
-                If .SaveCrBillColl(CrBillHdrDto, DietMealDtls) Then
+                If .SaveCrBillColl(CrBillHdrDto, CrBillColDtls) Then
                     RunScript("ShowSuccess('Data updated successfully');", False)
                 Else
                     RunScript("ShowError('Error','Failed to save');", False)

@@ -4,13 +4,10 @@ Namespace Cylaza.Mediware.CAS.Domain
         Public Function PatientNumberConvert(ByVal ptno As String) As String
             Dim result As String = ptno.Trim.ToUpper
             If result <> "" And result.Length < 6 And result.All(AddressOf Char.IsDigit) Then
-                result = result.PadLeft(6, CChar("0"))
+                result = result.PadLeft(6, "0"c)
             End If
             Return result
         End Function
-    End Class
-
-    Public Class DietBookCancelBLL
     End Class
 
     Public Class SettingsBLL
